@@ -51,7 +51,7 @@ Public Class Form1
         Dim bCloseValue As Boolean = ClosePrinter()
         Dim showmessage As String = ""
 
-        Dim szPort As String
+        Dim szPort As String = ""
         ' The case index follows the item order added in Form1_Load. Windows CE device names need
         ' the trailing colon.
         Select Case Me.m_cboCtrlSetPort.SelectedIndex
