@@ -7,7 +7,11 @@ Public Class Form1
         InitializeComponent()
 
         '여기에 초기화 코드를 추가하십시오.
+        m_MsgWnd = New MsgWnd()
     End Sub
+
+    ' Receives the driver's messages while the form lives.
+    Private m_MsgWnd As MsgWnd
 
     Public Declare Function InitPrinter Lib "Porti_IrDA.dll" (ByVal sPortName As String, ByVal BaudRate As Integer, ByVal Protocol As Boolean) As Integer
     Public Declare Function ControlCommand Lib "Porti_IrDA.dll" (ByVal Cmd() As Byte, ByVal Length As Integer) As Integer

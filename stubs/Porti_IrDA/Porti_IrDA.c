@@ -1,13 +1,24 @@
 /*
  * Stand-in for Porti_IrDA.dll, the printer's Windows CE driver, which cannot be had here; built
  * with gcc into a shared library of that name beside the program. The port "COMn:" is the file
- * COMn in the current directory: what the printer receives is appended to it.
+ * COMn in the current directory: what the printer receives is appended to it. The card in the
+ * reader is the text file card.txt in the current directory, tracks 1 to 3, one a line; what it
+ * reads is broadcast through the coredll.dll stand-in.
  */
 #include <fcntl.h>
+#include <stdint.h>
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
 #include <unistd.h>
+
+#define HWND_BROADCAST 0xFFFF
+#define DATA 0x44
+#define MSR_FAIL 0x4D
+#define CAN 0x18
+
+unsigned RegisterWindowMessage(const char *name);
+intptr_t SendMessage(intptr_t hwnd, unsigned msg, intptr_t wParam, intptr_t lParam);
 
 static int port = -1;
 static int protocol;
@@ -170,4 +181,40 @@ int ClosePrinter(void)
 	port = -1;
 	spool_length = 0;
 	return 1;
+}
+
+/* False reads track 2 and True track 3, as Form1's buttons '2 Track' and '3 Track' pass it. */
+void CardRead(int track2)
+{
+	unsigned msg = RegisterWindowMessage("VELTENEX_PRT_OK");
+	FILE *card;
+	char *line = NULL;
+	size_t capacity = 0;
+	ssize_t length = -1;
+	int track;
+
+	if (port < 0)
+		return;
+	card = fopen("card.txt", "r");
+	if (card != NULL) {
+		for (track = 1; track <= (track2 ? 3 : 2); track++)
+			if ((length = getline(&line, &capacity, card)) < 0)
+				break;
+		fclose(card);
+	}
+	if (length >= 0)
+		line[strcspn(line, "\r\n")] = '\0';
+	if (length >= 0 && line[0] != '\0')
+		SendMessage(HWND_BROADCAST, msg, DATA, (intptr_t)line);
+	else
+		SendMessage(HWND_BROADCAST, msg, MSR_FAIL, 0);
+	free(line);
+}
+
+void CardCancel(void)
+{
+	const unsigned char cancel = CAN;
+
+	if (port >= 0)
+		write(port, &cancel, 1);
 }
