@@ -102,7 +102,7 @@ int BmpSaveSpool(const char *bmp_path, int x, int y)
 	FILE *file;
 	long size;
 	unsigned char *bmp, *raster, *row, header[8] = { 0x1D, 'v', '0', 0 };
-	unsigned offset, bits, stride, row_bytes, i, j;
+	unsigned offset, palette, bits, stride, row_bytes, rows, i, j;
 	int width, height, bmp_row, dark, result = -2;
 
 	if (port < 0)
@@ -125,20 +125,22 @@ int BmpSaveSpool(const char *bmp_path, int x, int y)
 	offset = read_le(bmp + 10, 4);
 	width = (int)read_le(bmp + 18, 4);
 	height = (int)read_le(bmp + 22, 4);
+	rows = abs(height);
 	bits = read_le(bmp + 28, 2);
 	stride = ((unsigned)width * bits + 31) / 32 * 4;
+	palette = 14 + read_le(bmp + 14, 4);
 	if ((bits != 1 && bits != 24) || read_le(bmp + 30, 4) != 0 || width <= 0 || height == 0
-	    || (bits == 1 && 14 + read_le(bmp + 14, 4) + 8 > offset)
-	    || offset + (unsigned long)stride * abs(height) > (unsigned long)size)
+	    || (bits == 1 && palette + 8 > offset)
+	    || offset + (unsigned long)stride * rows > (unsigned long)size)
 		goto done;
 
 	row_bytes = (x + width + 7) / 8;
 	header[4] = row_bytes & 0xFF;
 	header[5] = row_bytes >> 8;
-	header[6] = (y + abs(height)) & 0xFF;
-	header[7] = (y + abs(height)) >> 8;
-	raster = calloc(row_bytes, y + abs(height));
-	for (i = 0; i < (unsigned)abs(height); i++) {
+	header[6] = (y + rows) & 0xFF;
+	header[7] = (y + rows) >> 8;
+	raster = calloc(row_bytes, y + rows);
+	for (i = 0; i < rows; i++) {
 		/* Rows are stored bottom-up unless the height is negative. */
 		bmp_row = height > 0 ? height - 1 - (int)i : (int)i;
 		row = bmp + offset + (unsigned long)stride * bmp_row;
@@ -146,14 +148,14 @@ int BmpSaveSpool(const char *bmp_path, int x, int y)
 			if (bits == 24) {
 				dark = is_dark(row[3 * j], row[3 * j + 1], row[3 * j + 2]);
 			} else {
-				const unsigned char *color = bmp + 14 + read_le(bmp + 14, 4) + 4 * (row[j / 8] >> (7 - j % 8) & 1);
+				const unsigned char *color = bmp + palette + 4 * (row[j / 8] >> (7 - j % 8) & 1);
 				dark = is_dark(color[0], color[1], color[2]);
 			}
 			if (dark)
 				raster[(y + i) * row_bytes + (x + j) / 8] |= 0x80 >> (x + j) % 8;
 		}
 	}
-	result = add_to_spool(header, sizeof header) + add_to_spool(raster, (size_t)row_bytes * (y + abs(height)));
+	result = add_to_spool(header, sizeof header) + add_to_spool(raster, (size_t)row_bytes * (y + rows));
 	free(raster);
 done:
 	free(bmp);
