@@ -40,6 +40,9 @@ Public Class Form1
         Me.m_cboCtrlBaud.Items.Add("19200 BPS")
         Me.m_cboCtrlBaud.Items.Add("38400 BPS")
         Me.m_cboCtrlBaud.Items.Add("57600 BPS")
+        ' Open before a choice is made uses COM1 at 9600.
+        Me.m_cboCtrlSetPort.SelectedIndex = 0
+        Me.m_cboCtrlBaud.SelectedIndex = 0
         ' Index 0 ("USE") is passed to InitPrinter as True.
         Me.m_cboCtrlProtocol.Items.Add("USE")
         Me.m_cboCtrlProtocol.Items.Add("NOT USE")
