@@ -21,7 +21,6 @@ unsigned RegisterWindowMessage(const char *name);
 intptr_t SendMessage(intptr_t hwnd, unsigned msg, intptr_t wParam, intptr_t lParam);
 
 static int port = -1;
-static int protocol;
 static unsigned char *spool;
 static size_t spool_length, spool_capacity;
 
@@ -54,7 +53,6 @@ int InitPrinter(const char *port_name, int baud_rate, int use_protocol)
 		port = -1;
 		return -3;
 	}
-	protocol = use_protocol;
 	return 1;
 }
 
