@@ -29,24 +29,22 @@ public class MsgWnd : MessageWindow {
 	}
 
 	protected unsafe override void WndProc(ref Microsoft.WindowsCE.Forms.Message msg) {
-		if(msg.Msg == (long)WM_RECEIVE_MSG) {
-			if((IntPtr)msg.WParam == (IntPtr)DATA) {
+		if(msg.Msg == WM_RECEIVE_MSG) {
+			if(msg.WParam == (IntPtr)DATA) {
 				MessageBox.Show("DATA");
-				String strResult;
 				// LParam is read as a null-terminated 8-bit string, so the sender must keep that
 				// buffer valid until this handler returns.
-				sbyte* szKey = (sbyte*)((IntPtr)msg.LParam).ToPointer();
-				strResult = new String(szKey);
-				MessageBox.Show(strResult);
-			} else if((IntPtr)msg.WParam == (IntPtr)EOT) {
+				sbyte* szKey = (sbyte*)msg.LParam.ToPointer();
+				MessageBox.Show(new String(szKey));
+			} else if(msg.WParam == (IntPtr)EOT) {
 				MessageBox.Show("EOT");
-			} else if((IntPtr)msg.WParam == (IntPtr)ETX) {
+			} else if(msg.WParam == (IntPtr)ETX) {
 				MessageBox.Show("ETX");
-			} else if((IntPtr)msg.WParam == (IntPtr)ACK) {
+			} else if(msg.WParam == (IntPtr)ACK) {
 				MessageBox.Show("ACK");
-			} else if((IntPtr)msg.WParam == (IntPtr)NACK) {
+			} else if(msg.WParam == (IntPtr)NACK) {
 				MessageBox.Show("NACK");
-			} else if((IntPtr)msg.WParam == (IntPtr)MSR_FAIL) {
+			} else if(msg.WParam == (IntPtr)MSR_FAIL) {
 				MessageBox.Show("MSR_FAIL");
 			}
 		} 
