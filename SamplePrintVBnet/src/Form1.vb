@@ -55,7 +55,7 @@ Public Class Form1
 
         ' InitPrinter answers -1 when the port is already open. Closing first lets a second Open
         ' apply a new port or speed. The close result is not used.
-        Dim bCloseValue As Boolean = ClosePrinter()
+        ClosePrinter()
         Dim showmessage As String = ""
 
         Dim szPort As String = ""
@@ -94,8 +94,7 @@ Public Class Form1
             Case 3
                 iBaud = 57600
             Case 4
-                ' &H1C200 is 115200.
-                iBaud = &H1C200
+                iBaud = 115200
         End Select
         Select Case Me.m_cboCtrlProtocol.SelectedIndex
             Case 0
@@ -120,7 +119,7 @@ Public Class Form1
             Case -5
                 showmessage = "No response from printer"
         End Select
-        Me.TextBox1.Text = showmessage.ToString()
+        Me.TextBox1.Text = showmessage
     End Sub
 
     ''' <summary>
@@ -152,7 +151,6 @@ Public Class Form1
     End Sub
 
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
-        Dim enter_data() As Byte
         Dim TmpCommand(2) As Byte
 
         '바코드 높이변경
@@ -405,8 +403,6 @@ Public Class Form1
 
     Private Sub Button10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button10.Click
         Dim ReturnSaveSpool As Integer
-        Dim showmessage As String = ""
-        Dim TmpStr As String = ""
 
         Dim chCmd(2) As Byte
         chCmd(0) = &H1B
@@ -468,7 +464,7 @@ Public Class Form1
         Else
             openmessage = "Close failure"
         End If
-        Me.TextBox1.Text = openmessage.ToString()
+        Me.TextBox1.Text = openmessage
     End Sub
 
 
