@@ -151,22 +151,22 @@ Public Class Form1
     End Sub
 
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
-        Dim TmpCommand(2) As Byte
+        Dim BarcodeHeight(2) As Byte
 
         '바코드 높이변경
-        TmpCommand(0) = &H1D
+        BarcodeHeight(0) = &H1D
         ' &H50 sets the height to 80 dots.
-        TmpCommand(1) = &H68
-        TmpCommand(2) = &H50
-        ControlCommand(TmpCommand, 3)
+        BarcodeHeight(1) = &H68
+        BarcodeHeight(2) = &H50
+        ControlCommand(BarcodeHeight, 3)
 
         '바코드 두께변경
-        Dim InitBarcode(2) As Byte
-        InitBarcode(0) = &H1D
-        InitBarcode(1) = &H77
+        Dim BarcodeWidth(2) As Byte
+        BarcodeWidth(0) = &H1D
+        BarcodeWidth(1) = &H77
         ' A module width of 2 dots.
-        InitBarcode(2) = &H2
-        ControlCommand(InitBarcode, 3)
+        BarcodeWidth(2) = &H2
+        ControlCommand(BarcodeWidth, 3)
 
         'HRI 문자 위치 설정
         Dim InitHrimark(2) As Byte
@@ -361,42 +361,42 @@ Public Class Form1
         Init(1) = &H40
         ControlCommand(Init, 2)
 
-        Dim left(2) As Byte
-        left(0) = &H1B
-        left(1) = &H4C
-        ControlCommand(left, 2)
+        Dim PageMode(2) As Byte
+        PageMode(0) = &H1B
+        PageMode(1) = &H4C
+        ControlCommand(PageMode, 2)
 
-        Dim ZoomBmp(10) As Byte
+        Dim PrintArea(10) As Byte
         ' In ESC/POS page mode, ESC W sets the print area as x, y, width and height, each two
         ' bytes with the low byte first. Width is &H0180 = 384 dots and height is &H00A7 = 167
         ' dots, starting at 0,0.
-        ZoomBmp(0) = &H1B
-        ZoomBmp(1) = &H57
-        ZoomBmp(2) = &H0
-        ZoomBmp(3) = &H0
-        ZoomBmp(4) = &H0
-        ZoomBmp(5) = &H0
-        ZoomBmp(6) = &H80
-        ZoomBmp(7) = &H1
-        ZoomBmp(8) = &HA7
-        ZoomBmp(9) = &H0
+        PrintArea(0) = &H1B
+        PrintArea(1) = &H57
+        PrintArea(2) = &H0
+        PrintArea(3) = &H0
+        PrintArea(4) = &H0
+        PrintArea(5) = &H0
+        PrintArea(6) = &H80
+        PrintArea(7) = &H1
+        PrintArea(8) = &HA7
+        PrintArea(9) = &H0
 
-        ControlCommand(ZoomBmp, 10)
+        ControlCommand(PrintArea, 10)
 
-        Dim SetLinefeed(1) As Byte
+        Dim ClearArea(1) As Byte
         ' In page mode, CAN clears any data already in the print area, so the bitmap starts from
         ' an empty page.
-        SetLinefeed(0) = &H18
-        ControlCommand(SetLinefeed, 1)
+        ClearArea(0) = &H18
+        ControlCommand(ClearArea, 1)
 
         ' The bitmap is read from the root of the device file system and placed at the top-left of
         ' the area.
         BmpSaveSpool("\veltenex.bmp", 0, 0)
 
-        Dim LinefeedSet(1) As Byte
+        Dim PrintPage(1) As Byte
         ' In page mode, FF prints the area collectively before the spool is sent.
-        LinefeedSet(0) = &HC
-        ControlCommand(LinefeedSet, 1)
+        PrintPage(0) = &HC
+        ControlCommand(PrintPage, 1)
         PrintSpool(True)
 
     End Sub
